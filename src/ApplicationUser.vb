@@ -26,6 +26,15 @@ End Class
 
 Public Class ApplicationDbContext
     Inherits IdentityDbContext(Of ApplicationUser)
+    Shared Sub New()
+        ' MariaDB names its utf8 columns' charset utf8mb3, which MySql.Data 6.9.5 does not know and
+        ' then refuses on every read. Its private charset table gets utf8mb3 as another name of utf8,
+        ' once, before the first database access.
+        Dim charSets = GetType(MySql.Data.MySqlClient.MySqlConnection).Assembly.GetType("MySql.Data.MySqlClient.CharSetMap")
+        Dim mapping = DirectCast(charSets.GetField("mapping", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Collections.IDictionary)
+        mapping("utf8mb3") = mapping("utf8")
+    End Sub
+
     Public Sub New()
         ' Uses the connection string named DefaultConnection. False skips the check that throws on
         ' an older Identity schema.
