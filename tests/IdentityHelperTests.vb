@@ -1,7 +1,7 @@
 Imports System.Web
 Imports DDLApplication
 
-''' <summary>IdentityHelper in-process, on requests and responses made here.</summary>
+''' <summary>IdentityHelper in-process, on a request made here.</summary>
 Public Class IdentityHelperTests
     <Fact>
     Public Sub ReadsTheQueryAndBuildsAbsoluteLinks()
