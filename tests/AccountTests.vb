@@ -45,11 +45,10 @@ Public Class AccountTests
         Register(New Browser(), email)
         Dim browser = New Browser()
         Assert.Contains("Invalid login attempt.", LogIn(browser, "/Contact", email, "Wrong1!"))
-        Dim site = New Uri(Environment.GetEnvironmentVariable("SITE_URL"))
         For Each returnUrl In {"/Contact", "~/Contact", "//elsewhere.example", "/\elsewhere.example", "https://elsewhere.example/", ""}
             browser = New Browser()
             Assert.Contains(Greeting(email), LogIn(browser, returnUrl, email, Password))
-            Assert.Equal(New Uri(site, If(returnUrl.EndsWith("/Contact"), "/Contact", "/")), browser.Url)
+            Assert.Equal(New Uri(Browser.Site, If(returnUrl.EndsWith("/Contact"), "/Contact", "/")), browser.Url)
         Next
     End Sub
 

@@ -2,6 +2,7 @@ Imports System.Net.Http
 
 ''' <summary>A cookie-keeping client of the started site, whose address SITE_URL gives.</summary>
 Public Class Browser
+    Public Shared ReadOnly Site As New Uri(Environment.GetEnvironmentVariable("SITE_URL"))
     Public ReadOnly Cookies As New CookieContainer()
     Public Status As HttpStatusCode
     Public Url As Uri
@@ -9,7 +10,7 @@ Public Class Browser
     Private ReadOnly client As HttpClient
 
     Public Sub New(Optional userAgent As String = "Mozilla/5.0 (X11; Linux x86_64) Chrome/120.0")
-        client = New HttpClient(New HttpClientHandler With {.CookieContainer = Cookies}) With {.BaseAddress = New Uri(Environment.GetEnvironmentVariable("SITE_URL"))}
+        client = New HttpClient(New HttpClientHandler With {.CookieContainer = Cookies}) With {.BaseAddress = Site}
         client.DefaultRequestHeaders.UserAgent.ParseAdd(userAgent)
     End Sub
 
