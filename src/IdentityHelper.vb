@@ -24,12 +24,12 @@ Public Class IdentityHelper
         Dim relativeUri As String = "/Account/ResetPassword?" + CodeKey + "=" + HttpUtility.UrlEncode(code)
         ' Combining with request.Url makes the link absolute, using the scheme and host this
         ' request arrived on.
-        Return (New System.Uri(request.Url, relativeUri)).AbsoluteUri.ToString()
+        Return (New System.Uri(request.Url, relativeUri)).AbsoluteUri
     End Function
 
     Public Shared Function GetUserConfirmationRedirectUrl(code As String, userId As String, request As HttpRequest) As String
         Dim relativeUri As String = "/Account/Confirm?" + CodeKey + "=" + HttpUtility.UrlEncode(code) + "&" + UserIdKey + "=" + HttpUtility.UrlEncode(userId)
-        Return (New System.Uri(request.Url, relativeUri)).AbsoluteUri.ToString()
+        Return (New System.Uri(request.Url, relativeUri)).AbsoluteUri
     End Function
 
     Private Shared Function IsLocalUrl(url As String) As Boolean
