@@ -11,8 +11,7 @@ Public Class ApplicationUser
     ''' </summary>
     Public Function GenerateUserIdentity(manager As ApplicationUserManager) As System.Security.Claims.ClaimsIdentity
         ' Note the authenticationType must match the one defined in CookieAuthenticationOptions.AuthenticationType
-        Dim userIdentity = manager.CreateIdentity(Me, DefaultAuthenticationTypes.ApplicationCookie)
-        Return userIdentity
+        Return manager.CreateIdentity(Me, DefaultAuthenticationTypes.ApplicationCookie)
     End Function
 
 
